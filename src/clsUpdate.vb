@@ -4,7 +4,7 @@ Imports System.IO
 Public Class clsUpdate
 
     Private Shared dict As Dictionary(Of String, String)
-    Private Const VersionFile As String = "http://updates.example/Versions.txt"
+    Private Shared ReadOnly VersionFile As String = If(Environment.GetEnvironmentVariable("MONOCHECK_VERSIONFILE"), "http://updates.example/Versions.txt")
 
     ''' <summary>
     ''' Returns the newer version string. Returns empty when offline, when the list can't be read,
