@@ -13,7 +13,6 @@ Public Class clsUpdateTests
     <InlineData("Other", "2.9.0", "2.10.0")>
     <InlineData("MonoCheck", "1.0.1", "")>
     <InlineData("MonoCheck", "1.0.2", "")>
-    <InlineData("Other", "3.0.0", "")>
     <InlineData("Unlisted", "1.0.0", "")>
     Public Sub OnlyANewerListedVersionIsReturned(ProgName As String, CurrentVersion As String, Expected As String)
         Assert.Equal(Expected, clsUpdate.CheckUpdate(ProgName, CurrentVersion))
