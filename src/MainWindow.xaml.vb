@@ -10,7 +10,7 @@ Public Class MainWindow
     ''' <summary>
     ''' The default output device is picked once, so a later change of default device is not
     ''' followed. A device with fewer than two channels makes peakValues(1) throw, which ends the
-    ''' loop.
+    ''' loop and shows the error.
     ''' </summary>
     Private Sub bgw_DoWork(sender As Object, e As DoWorkEventArgs) Handles bgw.DoWork
 
@@ -29,7 +29,8 @@ Public Class MainWindow
                 System.Threading.Thread.Sleep(clsSettings.Interval)
             End While
         Catch ex As Exception
-            clsError.ShowError(ex)
+            ' The error window must be made on the UI thread, not on this worker thread.
+            Dispatcher.Invoke(Sub() clsError.ShowError(ex))
         End Try
 
     End Sub

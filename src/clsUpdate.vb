@@ -62,7 +62,6 @@ Public Class clsUpdate
             dict = New Dictionary(Of String, String)
 
             Dim wc As New WebClient
-            Dim objStreamReader As IO.StreamReader
             Dim strData_Split() As String
             Dim objReadStream As Stream
 
@@ -73,17 +72,18 @@ Public Class clsUpdate
                 Return False
             End Try
 
-            objStreamReader = New IO.StreamReader(objReadStream)
-
-            Do While objStreamReader.Peek >= 0
-                ' Split with no arguments splits on whitespace, so "Prog 1.2.3" gives two fields;
-                ' other lines are skipped.
-                strData_Split = objStreamReader.ReadLine.Split
-                If strData_Split.Count = 2 Then
-                    dict.Add(strData_Split(0), strData_Split(1))
-                    ret = True
-                End If
-            Loop
+            ' Closing the reader closes the response stream and its connection, also when Add throws.
+            Using objStreamReader As New IO.StreamReader(objReadStream)
+                Do While objStreamReader.Peek >= 0
+                    ' Split with no arguments splits on whitespace, so "Prog 1.2.3" gives two fields;
+                    ' other lines are skipped.
+                    strData_Split = objStreamReader.ReadLine.Split
+                    If strData_Split.Count = 2 Then
+                        dict.Add(strData_Split(0), strData_Split(1))
+                        ret = True
+                    End If
+                Loop
+            End Using
 
         Catch ex As Exception
             clsError.ShowError(ex)
