@@ -43,12 +43,11 @@ Public Class clsUpdate
     ''' Major.Minor.Build matches the three-part format that NewExists compares, e.g. "2.5.1".
     ''' </summary>
     Public Shared Function CheckUpdate() As String
-        Dim strExeFilespec As String
+        Dim CurrentVersion As String
         Dim ver = My.Application.Info.Version
-        strExeFilespec = $"{ver.Major}.{ver.Minor}.{ver.Build}"
-        ver = Nothing
+        CurrentVersion = $"{ver.Major}.{ver.Minor}.{ver.Build}"
 
-        Return CheckUpdate(My.Application.Info.ProductName, strExeFilespec)
+        Return CheckUpdate(My.Application.Info.ProductName, CurrentVersion)
     End Function
 
     ''' <summary>
